@@ -1,0 +1,43 @@
+Imports System.Xml
+Imports System.Xml.Serialization
+
+
+<XmlRoot("Chapter")>
+Public Class Chapter
+
+    ' The chapter's name
+    <XmlAttribute("Title")>
+    Public title As String
+    <XmlAttribute("Assign")>
+    Public assign As DateTime
+    <XmlAttribute("Subject")>
+    Public subject As String
+    ''' <summary>
+    ''' XmlSerializer writes a Char as its numeric code, so this attribute holds a number, not a
+    ''' letter.
+    ''' </summary>
+    <XmlAttribute("Complete")>
+    Public complete As Char
+    <XmlAttribute("Revised")>
+    Public revised As Char
+    <XmlAttribute("HoursNeeded")>
+    Public HoursNeeded As Integer
+
+    ' Empty constructor needed for serialization
+    Public Sub New()
+
+    End Sub
+
+    ''' <summary>
+    ''' Complete and revised stay at the null character.
+    ''' </summary>
+    Public Sub New(t As String, a As DateTime, s As String)
+
+        title = t
+        assign = a
+        subject = s
+        HoursNeeded = 0
+    End Sub
+
+
+End Class

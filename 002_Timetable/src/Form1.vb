@@ -1,0 +1,212 @@
+Imports System.Windows.Forms.ListView
+Imports MetroFramework
+Imports System.Xml
+Imports System.Xml.Serialization
+Imports System.IO
+
+Public Class Form1
+    ''' <summary>
+    ''' Holds the chapters; each ListView row mirrors one of them, linked by the title in column 1.
+    ''' </summary>
+    Public timetable As List(Of Chapter)
+    
+    Private Sub NewTimetableToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NewTimetableToolStripMenuItem.Click
+        Form2.Show()
+        ' Hidden rather than closed, so this form and its timetable stay in memory.
+        Hide()
+    End Sub
+
+    Private Sub LoadTimetableToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LoadTimetableToolStripMenuItem.Click
+        Try
+            If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Dim x As New Xml.Serialization.XmlSerializer(GetType(List(Of Chapter)))
+                Using reader As IO.FileStream = IO.File.OpenRead(OpenFileDialog1.FileName)
+                    ' The list is replaced only after deserialization succeeds; a bad file leaves
+                    ' the previous timetable.
+                    timetable = CType(x.Deserialize(reader), List(Of Chapter))
+                End Using
+                For Each chapter As Chapter In timetable
+                    Dim items() As String = {chapter.subject, chapter.title, CStr(chapter.assign), CStr(chapter.HoursNeeded), CStr(chapter.complete), CStr(chapter.revised)}
+                    Dim list As New ListViewItem(items)
+                    ' A chapter counts as overdue when its date is before today and it is still
+                    ' "O" (not done).
+                    If chapter.assign < Now.Date Then
+                        If chapter.complete = "O"c Then
+                            list.BackColor = Color.Red
+                        End If
+                    End If
+                    ' Without this, the item's own style overrides the subitem fonts set below.
+                    list.UseItemStyleForSubItems = False
+                    ' Columns 4 and 5 hold the characters "O" and "P"; Wingdings 2 draws them as
+                    ' symbols rather than letters.
+                    list.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                    list.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                    ListView1.Items.Add(list)
+                Next
+            End If
+        Catch ex As Exception
+            'No need to display any error message
+        End Try
+    End Sub
+
+    Private Sub SaveTimetableToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveTimetableToolStripMenuItem.Click
+        Try
+            If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
+                Dim x As New Xml.Serialization.XmlSerializer(timetable.GetType)
+                Using writer As IO.FileStream = IO.File.Create(SaveFileDialog1.FileName)
+                    x.Serialize(writer, timetable)
+                End Using
+            End If
+        Catch ex As Exception
+            'Display nothing
+        End Try
+    End Sub
+
+    Private Sub MarkAsDoneOnceToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MarkAsDoneOnceToolStripMenuItem.Click
+        Try
+            Dim item As ListView.SelectedListViewItemCollection
+            Dim theItem As ListViewItem
+            Dim tmp As String
+            item = ListView1.SelectedItems
+            ' MultiSelect is off, so at most one row is selected; with none, this index throws and
+            ' the Catch leaves everything unchanged.
+            theItem = item(0)
+            theItem.SubItems(4).Text = "P"
+            tmp = theItem.SubItems(1).Text
+            For Each chapter As Chapter In timetable
+                ' Rows are matched to chapters by title only, so every chapter sharing that title
+                ' is updated.
+                If tmp = chapter.title Then
+                    chapter.complete = "P"c
+                End If
+            Next
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub MarkAsRevisedToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MarkAsRevisedToolStripMenuItem.Click
+        Try
+            Dim item As ListView.SelectedListViewItemCollection
+            Dim theItem As ListViewItem
+            Dim tmp As String
+            item = ListView1.SelectedItems
+            theItem = item(0)
+            ' A chapter must be done once before it can be revised; the check reads the row text,
+            ' not the chapter.
+            If theItem.SubItems(4).Text = "O" Then
+                MessageBox.Show("Chapter needs to be done once before revising.", "Productivity", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Exit Sub
+            Else
+                theItem.SubItems(5).Text = "P"
+                theItem.BackColor = Color.Green
+            End If
+            tmp = theItem.SubItems(1).Text
+            For Each chapter As Chapter In timetable
+                If tmp = chapter.title Then
+                    chapter.revised = "P"c
+                End If
+            Next
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub ClearChaptersToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ClearChaptersToolStripMenuItem.Click
+        Dim remove As Chapter
+        ' Iterates a copy so that removing from the list does not break the enumeration.
+        For Each remove In timetable.ToList()
+            ' Compares the date part only, so any time of day on today's date matches.
+            If remove.assign.Date = Today Then
+                timetable.Remove(remove)
+            End If
+        Next
+        ListView1.Items.Clear()
+        For Each chapter As Chapter In timetable
+            Dim items() As String = {chapter.subject, chapter.title, CStr(chapter.assign), CStr(chapter.HoursNeeded), CStr(chapter.complete), CStr(chapter.revised)}
+            Dim list As New ListViewItem(items)
+            If chapter.assign < Now.Date Then
+                If chapter.complete = "O"c Then
+                    list.BackColor = Color.Red
+                End If
+            End If
+            list.UseItemStyleForSubItems = False
+            list.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+            list.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+            ListView1.Items.Add(list)
+        Next
+    End Sub
+    Private Sub ViewAllChaptersToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ViewAllChaptersToolStripMenuItem.Click
+        ' Cleared first so that opening the view again does not repeat rows.
+        TodayChapters.ListView1.Items.Clear()
+        For Each chapter As Chapter In timetable
+            If chapter.assign.Date = Today Then
+                Dim item() As String = {chapter.subject, chapter.title, CStr(chapter.HoursNeeded)}
+                Dim list As New ListViewItem(item)
+                TodayChapters.ListView1.Items.Add(list)
+            End If
+        Next
+        TodayChapters.Show()
+    End Sub
+
+    Private Sub DateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DateToolStripMenuItem.Click
+        Try
+            ' CDate parses with the current culture; text it cannot parse throws before any
+            ' chapter is touched.
+            Dim date1 As DateTime = CDate(InputBox("Enter the new date value in mm/dd/yyyy format.", "Productivity - Timetable Manager"))
+            Dim selected As ListView.SelectedListViewItemCollection
+            Dim item As ListViewItem
+            Dim string1 As String
+            selected = ListView1.SelectedItems
+            item = selected(0)
+            string1 = item.SubItems(1).Text
+            For Each chapter As Chapter In timetable
+                If chapter.title = string1 Then
+                    chapter.assign = date1
+                End If
+            Next
+            ListView1.Items.Clear()
+            For Each chapter As Chapter In timetable
+                ' This rebuild shows the short date and sets no overdue colour.
+                Dim items() As String = {chapter.subject, chapter.title, chapter.assign.ToString("d"), CStr(chapter.HoursNeeded), CStr(chapter.complete), CStr(chapter.revised)}
+                Dim list As New ListViewItem(items)
+                list.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                list.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                list.UseItemStyleForSubItems = False
+                ListView1.Items.Add(list)
+            Next
+        Catch ex As Exception
+
+        End Try
+    End Sub
+
+    Private Sub HoursNeededToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles HoursNeededToolStripMenuItem.Click
+        Try
+            ' CInt rounds to even, so "2.5" becomes 2 and "3.5" becomes 4; non-numeric input
+            ' throws before any change.
+            Dim hours As Integer = CInt(InputBox("Enter the new value.", "Productivity - Timetable Manager"))
+            Dim selected As ListView.SelectedListViewItemCollection
+            Dim item As ListViewItem
+            Dim string1 As String
+            selected = ListView1.SelectedItems
+            item = selected(0)
+            string1 = item.SubItems(1).Text
+            For Each chapter As Chapter In timetable
+                If chapter.title = string1 Then
+                    chapter.HoursNeeded = hours
+                End If
+            Next
+            ListView1.Items.Clear()
+            For Each chapter As Chapter In timetable
+                Dim items() As String = {chapter.subject, chapter.title, chapter.assign.ToString("d"), CStr(chapter.HoursNeeded), CStr(chapter.complete), CStr(chapter.revised)}
+                Dim list As New ListViewItem(items)
+                list.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                list.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                list.UseItemStyleForSubItems = False
+                ListView1.Items.Add(list)
+            Next
+        Catch ex As Exception
+
+        End Try
+    End Sub
+End Class

@@ -1,0 +1,34 @@
+using System;
+using System.Xml.Serialization;
+
+
+namespace FlashCards
+{
+    [XmlRoot("Card")]
+    public class Card
+    {
+        /// <summary>
+        /// Stored as attributes, so null fields are omitted from the XML.
+        /// </summary>
+        [XmlAttribute("Content")]
+        public String Content;
+
+        [XmlAttribute("Back")]
+        public String Back;
+
+        [XmlAttribute("Recall")]
+        public int Recall;
+
+        /// <summary>
+        /// XmlSerializer needs a public parameterless constructor to create cards when loading;
+        /// removing it breaks deserialization.
+        /// </summary>
+        public Card(){}
+        public Card(String c, String b, int r)
+        {
+            this.Content = c;
+            this.Back = b;
+            this.Recall = r;
+        }
+    }
+}
