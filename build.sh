@@ -5,7 +5,7 @@ set -e
 cd "$(dirname "$0")"
 dotnet build All.slnx -nologo -v quiet
 runner=$(ls "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
-tests=$(ls */tests/bin/Debug/net48/*.Tests.dll)
+tests=$(find */tests -path "*/bin/Debug/net48/*.Tests.dll" | sort)
 results=$(mktemp -d)
 export MONO_IOMAP=all
 display=""
