@@ -1,9 +1,6 @@
 using System;
 using System.Windows.Forms;
-using OblaLio.Application;
-using OblaLio.Modeler;
 using OblaLio.Journal;
-using Point  = OblaLio.Geometry.Point;
 
 namespace OblaLio
 {

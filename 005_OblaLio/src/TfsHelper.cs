@@ -1,10 +1,5 @@
 using System.IO;
 using System.Text;
-using OblaLio.Application;
-using OblaLio.Application.Extensibility;
-using OblaLio.Automation;
-using OblaLio.Core;
-using OblaLio.Modeler;
 using System;
 using System.Diagnostics;
 using System.Windows.Forms;
