@@ -17,9 +17,9 @@ Public Class Chapter
     ''' letter.
     ''' </summary>
     <XmlAttribute("Complete")>
-    Public complete As Char
+    Public complete As Char = "O"c
     <XmlAttribute("Revised")>
-    Public revised As Char
+    Public revised As Char = "O"c
     <XmlAttribute("HoursNeeded")>
     Public HoursNeeded As Integer
 
@@ -29,7 +29,7 @@ Public Class Chapter
     End Sub
 
     ''' <summary>
-    ''' Complete and revised stay at the null character.
+    ''' Complete and revised start as "O" (not done), as the rows show them.
     ''' </summary>
     Public Sub New(t As String, a As DateTime, s As String)
 

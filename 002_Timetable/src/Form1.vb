@@ -25,6 +25,7 @@ Public Class Form1
                     ' the previous timetable.
                     timetable = CType(x.Deserialize(reader), List(Of Chapter))
                 End Using
+                ListView1.Items.Clear()
                 For Each chapter As Chapter In timetable
                     Dim items() As String = {chapter.subject, chapter.title, CStr(chapter.assign), CStr(chapter.HoursNeeded), CStr(chapter.complete), CStr(chapter.revised)}
                     Dim list As New ListViewItem(items)

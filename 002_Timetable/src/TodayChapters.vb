@@ -1,0 +1,3 @@
+Public Class TodayChapters
+
+End Class
