@@ -51,6 +51,27 @@ Partial Public Class RadRibbonForm1
         dialog.ShowDialog(Me)
     End Sub
 
+    Private Sub RadSchedulerReminder1_RemindObjectShown(sender As Object, e As RadRemindObjectArgs)
+        ' One alert per due reminder; its Open button carries the appointment, and closing the
+        ' alert forgets it.
+        If openedAlerts.Contains(e.RemindObject) Then
+            Exit Sub
+        End If
+        openedAlerts.Add(e.RemindObject)
+
+        Dim button As New RadButtonElement()
+        button.Text = "Open"
+        button.Tag = e.RemindObject
+        AddHandler button.Click, AddressOf radButtonElement_Click
+
+        Dim alert As New RadDesktopAlert()
+        alert.CaptionText = e.RemindObject.Subject
+        alert.ContentText = e.RemindObject.Start.ToString()
+        alert.ButtonItems.Add(button)
+        AddHandler alert.AlertClosed, AddressOf radDesktopAlert_AlertClosed
+        alert.Show()
+    End Sub
+
     Private Sub radDesktopAlert_AlertClosed(ByVal sender As Object, ByVal args As RadPopupClosedEventArgs)
         Dim alert As RadDesktopAlert = TryCast(sender, RadDesktopAlert)
         openedAlerts.Remove(DirectCast(alert.ButtonItems(0).Tag, IRemindObject))
