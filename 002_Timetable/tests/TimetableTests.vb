@@ -6,6 +6,7 @@ Imports Timetable.My
 ' Each test drives the program's default instances through Form1's menu, as a user does; the
 ' modal boxes and file dialogs it opens are answered by Answer.
 Public Class TimetableTests
+    Implements IDisposable
     ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
 
     Public Sub New()
@@ -14,6 +15,10 @@ Public Class TimetableTests
         MyProject.Forms.Form2 = Nothing
         MyProject.Forms.TodayChapters = Nothing
         MyProject.Forms.Form1.Show()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Directory.Delete(folder, True)
     End Sub
 
     ' Clicks, and answers the first modal window it opens: types into its text box, then presses
@@ -66,15 +71,15 @@ Public Class TimetableTests
     End Function
 
     ' Algebra and Optics today, Cells tomorrow.
-    Shared Function RunWizard() As String
+    Shared Sub RunWizard()
         AddChapters()
         MyProject.Forms.Form2.MetroTile2.PerformClick()
         Plan(Today, Today.AddDays(1))
         Drag("Algebra") : Drag("Optics")
         MyProject.Forms.Form2.MetroTile4.PerformClick()
         Drag("Cells")
-        Return Answer(AddressOf MyProject.Forms.Form2.MetroTile4.PerformClick)
-    End Function
+        Answer(AddressOf MyProject.Forms.Form2.MetroTile4.PerformClick)
+    End Sub
 
     Function Save() As String
         Dim file = Path.Combine(folder, "saved.timetable")
@@ -194,9 +199,9 @@ Public Class TimetableTests
     Sub ViewAllChaptersListsTodaysChapters()
         LoadOwn()
         MyProject.Forms.Form1.ViewAllChaptersToolStripMenuItem.PerformClick()
-        Dim today = MyProject.Forms.TodayChapters.ListView1.Items.Cast(Of ListViewItem).
+        Dim listed = MyProject.Forms.TodayChapters.ListView1.Items.Cast(Of ListViewItem).
             Select(Function(r) r.Text & "|" & r.SubItems(1).Text & "|" & r.SubItems(2).Text)
-        Assert.Equal({"Biology|Cells|3"}, today)
+        Assert.Equal({"Biology|Cells|3"}, listed)
         Assert.True(MyProject.Forms.TodayChapters.Visible)
     End Sub
 
