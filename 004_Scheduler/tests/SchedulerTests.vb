@@ -196,8 +196,11 @@ Public Class SchedulerTests
         Dim start As Date = Date.Now.AddSeconds(-1)
         Dim isNew As Func(Of Boolean) = Function() Directory.Exists(pdf) AndAlso New DirectoryInfo(pdf).GetFiles().Any(Function(f) f.LastWriteTime >= start)
         form.RadScheduler1.Appointments.Add(New Appointment With {.Subject = "Printed", .Start = Date.Today.AddHours(9), .End = Date.Today.AddHours(10)})
-        WhenShown(Function(f) f.Text = "Print", Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick())
+        ' A preview first, as a user may do: printing afterwards still goes to the printer.
+        WhenShown(Function(f) TypeOf f Is RadPrintPreviewDialog, Sub(f) f.Close())
         OpenBackstage(form.BackstageTabItem3)
+        form.RadButton4.PerformClick()
+        WhenShown(Function(f) f.Text = "Print", Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick())
         form.RadButton3.PerformClick()
         PumpUntil(isNew, 30)
         Assert.True(isNew())

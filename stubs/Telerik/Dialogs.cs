@@ -11,7 +11,7 @@ namespace Telerik.WinControls.UI.Scheduler.Dialogs
         // Lays out the fields top-down with OK and Cancel below them.
         internal static void Build(Form form, string title, params Control[] fields)
         {
-            var panel = new FlowLayoutPanel { Dock = DockStyle.Fill, FlowDirection = FlowDirection.TopDown, Padding = new Padding(10) };
+            var panel = new FlowLayoutPanel { Dock = DockStyle.Fill, FlowDirection = FlowDirection.TopDown, WrapContents = false, Padding = new Padding(10) };
             var ok = new Button { Text = "OK", DialogResult = DialogResult.OK };
             var cancel = new Button { Text = "Cancel", DialogResult = DialogResult.Cancel };
             panel.Controls.AddRange(fields);
@@ -21,8 +21,8 @@ namespace Telerik.WinControls.UI.Scheduler.Dialogs
             form.AcceptButton = ok;
             form.CancelButton = cancel;
             form.FormBorderStyle = FormBorderStyle.FixedDialog;
-            form.StartPosition = FormStartPosition.CenterParent;
-            form.ClientSize = new Size(260, 60 + 27 * fields.Length);
+            form.StartPosition = FormStartPosition.CenterScreen;
+            form.ClientSize = new Size(260, 80 + 27 * fields.Length);
         }
 
         internal static DateTimePicker Picker(DateTime value) =>

@@ -31,6 +31,20 @@ namespace Telerik.WinControls.UI
 
     public class RadPrintPreviewDialog : PrintPreviewDialog
     {
+        public RadPrintPreviewDialog()
+        {
+            Size = new Size(900, 760);
+            StartPosition = FormStartPosition.CenterScreen;
+        }
+
+        // Mono's preview keeps the print controller of a document's earlier preview; a fresh one
+        // lets each preview render the document anew.
+        protected override void OnLoad(EventArgs e)
+        {
+            Document.PrintController = new StandardPrintController();
+            base.OnLoad(e);
+        }
+
         public string ThemeName { get; set; }
     }
 

@@ -4,6 +4,7 @@ using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
 using System.Drawing;
+using System.Drawing.Printing;
 using System.Globalization;
 using System.IO;
 using System.Linq;
@@ -201,6 +202,7 @@ namespace Telerik.WinControls.UI
             if (showDialog)
                 using (var dialog = new PrintDialog { Document = document, UseEXDialog = true })
                     if (dialog.ShowDialog() != DialogResult.OK) return;
+            document.PrintController = new StandardPrintController();   // not an earlier preview's
             document.Print();
         }
 
