@@ -11,8 +11,10 @@ export MONO_IOMAP=all
 display=""
 [ -n "$DISPLAY" ] || display="xvfb-run -a"
 status=0
-$display mono "$runner" $tests -parallel none -noappdomain -xml "$results/tests.xml" || status=$?
-count() { grep -o '<assembly [^>]*' "$results/tests.xml" | grep -o " $1=\"[0-9]*\"" | grep -o '[0-9]*' | awk '{ n += $1 } END { print n + 0 }'; }
+for t in $tests; do   # one runner a test assembly, so the windows of one part don't meet another's
+    $display mono "$runner" "$t" -parallel none -noappdomain -xml "$results/$(basename "$t").xml" || status=$?
+done
+count() { cat "$results"/*.xml | grep -o '<assembly [^>]*' | grep -o " $1=\"[0-9]*\"" | grep -o '[0-9]*' | awk '{ n += $1 } END { print n + 0 }'; }
 passed=$(count passed)
 failed=$(( $(count failed) + $(count errors) ))
 echo "$passed passed, $failed failed"

@@ -10,6 +10,9 @@ Public Class TimetableTests
     ReadOnly folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
 
     Public Sub New()
+        ' Mono's file dialog opens at its last folder, else at the Desktop, and stops at an error box
+        ' when that folder is missing.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         Directory.CreateDirectory(folder)
         MyProject.Forms.Form1 = Nothing
         MyProject.Forms.Form2 = Nothing

@@ -13,6 +13,9 @@ Public Class SchedulerTests
     Private ReadOnly dir As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
 
     Public Sub New()
+        ' Mono's file dialog opens at its last folder, else at the Desktop, and stops at an error box
+        ' when that folder is missing.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
         form.Show()
         Application.DoEvents()
     End Sub
