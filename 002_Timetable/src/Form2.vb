@@ -76,6 +76,7 @@ Public Class Form2
         ' day 4, which is endDate + 1. It also ends once no chapters are left to drag.
         If currDate = endDate.AddDays(1) OrElse DragDropListBox1.Items.Count = 0 Then
             MetroFramework.MetroMessageBox.Show(Me, "Timetable Setup Complete!", "Productivity", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Form1.ListView1.Items.Clear()
             For Each chap In Form1.timetable
                 Dim arr() As String = {chap.subject, chap.title, chap.assign.ToString("d"), chap.HoursNeeded, "O", "O"}
                 Dim itm As New ListViewItem(arr)

@@ -142,9 +142,11 @@ Public Class TimetableTests
     End Sub
 
     <Fact>
-    Sub TimetableSavedAfterWizardLoadsBackWithSameRowsAndMarksAndStillRefusesRevised()
+    Sub TimetableSavedAfterSecondWizardRunLoadsBackWithItsRowsOnlyAndMarksAndStillRefusesRevised()
+        RunWizard()
         RunWizard()
         Dim shown = Rows()
+        Assert.Equal(3, shown.Length)
         Load(Save())
         Assert.Equal(shown, Rows())
         [Select](0)
