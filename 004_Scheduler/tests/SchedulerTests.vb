@@ -1,3 +1,4 @@
+Imports System.Diagnostics
 Imports System.Drawing
 Imports System.IO
 Imports Scheduler.My
@@ -193,20 +194,34 @@ Public Class SchedulerTests
         Assert.Empty(form.RadScheduler1.Appointments)
     End Sub
 
-    <Fact>
-    Sub PrintSendsThePagesToThePrinter()
+    ' The text of the newest PDF that the PDF printer wrote since start, or "" before it is whole.
+    Private Shared Function PrintedText(start As Date) As String
         Dim pdf As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), "PDF")
+        Dim file As FileInfo = If(Directory.Exists(pdf), New DirectoryInfo(pdf).GetFiles("*.pdf").Where(Function(f) f.LastWriteTime >= start).OrderBy(Function(f) f.LastWriteTime).LastOrDefault(), Nothing)
+        If file Is Nothing Then Return ""
+        Dim info As New ProcessStartInfo("pdftotext", """" & file.FullName & """ -") With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True}
+        Using p As Process = Process.Start(info)
+            Dim text As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return If(p.ExitCode = 0, text, "")
+        End Using
+    End Function
+
+    <Fact>
+    Sub PrintSendsEveryDayOfTheStyleWithItsAppointmentsToThePrinter()
         Dim start As Date = Date.Now.AddSeconds(-1)
-        Dim isNew As Func(Of Boolean) = Function() Directory.Exists(pdf) AndAlso New DirectoryInfo(pdf).GetFiles().Any(Function(f) f.LastWriteTime >= start)
-        form.RadScheduler1.Appointments.Add(New Appointment With {.Subject = "Printed", .Start = Date.Today.AddHours(9), .End = Date.Today.AddHours(10)})
+        Dim last As Date = form.RadScheduler1.PrintStyle.EndDate.Date
+        form.RadScheduler1.Appointments.Add(New Appointment With {.Subject = "Printed on the last day", .Start = last.AddHours(9), .End = last.AddHours(10)})
         ' A preview first, as a user may do: printing afterwards still goes to the printer.
         WhenShown(Function(f) TypeOf f Is RadPrintPreviewDialog, Sub(f) f.Close())
         OpenBackstage(form.BackstageTabItem3)
         form.RadButton4.PerformClick()
         WhenShown(Function(f) f.Text = "Print", Sub(f) f.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick())
         form.RadButton3.PerformClick()
-        PumpUntil(isNew, 30)
-        Assert.True(isNew())
+        PumpUntil(Function() PrintedText(start).Contains("Printed on the last day"), 30)
+        Dim text As String = PrintedText(start)
+        Assert.Contains("Printed on the last day", text)
+        Assert.Contains(last.ToString("D"), text)
     End Sub
 
     <Fact>
@@ -245,15 +260,20 @@ Public Class SchedulerTests
     End Sub
 
     <Fact>
-    Sub DueReminderRaisesAnAlertWhoseOpenShowsTheEditDialog()
-        Dim due As New Appointment With {.Subject = "Due", .Start = Date.Today.AddHours(10), .End = Date.Today.AddHours(11), .Reminder = TimeSpan.FromMinutes(15)}
+    Sub OnlyTheDueReminderRaisesAnAlertAndIsListedInTheAlarmWindowWhoseOpenItemAndTheAlertsOpenShowTheEditDialog()
+        Dim due As New Appointment With {.Subject = "Due", .Start = Date.Now, .End = Date.Now.AddHours(1), .Reminder = TimeSpan.FromMinutes(30)}
         form.RadScheduler1.Appointments.Add(due)
-        form.RadScheduler1.Appointments.Add(New Appointment With {.Subject = "Later", .Start = Date.Today.AddDays(3), .End = Date.Today.AddDays(3), .Reminder = TimeSpan.FromDays(1)})
-        form.RadScheduler1.Appointments.Add(New Appointment With {.Subject = "None", .Start = Date.Today.AddHours(9), .End = Date.Today.AddHours(9)})
+        ' Its reminder time is hours away.
+        form.RadScheduler1.Appointments.Add(New Appointment With {.Subject = "Later", .Start = Date.Now.AddHours(3), .End = Date.Now.AddHours(4), .Reminder = TimeSpan.FromMinutes(15)})
+        ' Its reminder time has passed, but it starts tomorrow, after the reminder's interval.
+        form.RadScheduler1.Appointments.Add(New Appointment With {.Subject = "Tomorrow", .Start = Date.Today.AddHours(25), .End = Date.Today.AddHours(26), .Reminder = TimeSpan.FromHours(25)})
+        form.RadScheduler1.Appointments.Add(New Appointment With {.Subject = "None", .Start = Date.Now, .End = Date.Now})
         PumpUntil(Function() Application.OpenForms.OfType(Of RadDesktopAlert)().Any(), 5)
         PumpUntil(Function() False, 1)
         Dim alert As RadDesktopAlert = Application.OpenForms.OfType(Of RadDesktopAlert)().Single()
         Assert.Equal("Due", alert.CaptionText)
+        Dim alarm As AlarmForm = Application.OpenForms.OfType(Of AlarmForm)().Single()
+        Assert.Equal({"Due"}, alarm.Controls.OfType(Of ListView)().Single().Items.Cast(Of ListViewItem)().Select(Function(i) i.Text))
 
         Dim shown As New List(Of String)
         Dim closeEditDialog = Sub(f As Form)
@@ -263,7 +283,7 @@ Public Class SchedulerTests
         WhenShown(Function(f) TypeOf f Is EditAppointmentDialog, closeEditDialog)
         DirectCast(alert.ButtonItems(0), Button).PerformClick()
         WhenShown(Function(f) TypeOf f Is EditAppointmentDialog, closeEditDialog)
-        form.RadSchedulerReminder1.OpenItem(due)
+        alarm.Controls.OfType(Of Button)().Single(Function(b) b.Text = "Open Item").PerformClick()
         Assert.Equal({"Appointment - Due", "Appointment - Due"}, shown)
 
         alert.Close()

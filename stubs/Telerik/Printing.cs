@@ -25,7 +25,11 @@ namespace Telerik.WinControls.UI
         {
             base.OnPrintPage(e);
             var scheduler = AssociatedObject as RadScheduler;
-            e.HasMorePages = scheduler?.PrintStyle?.PrintPage(e.Graphics, e.MarginBounds, scheduler, page++) ?? false;
+            // Mono places a printer's text in points whatever the page unit, so the page is drawn
+            // in points (72 to the inch; the margins are in hundredths of an inch).
+            e.Graphics.PageUnit = GraphicsUnit.Point;
+            Rectangle m = e.MarginBounds, area = Rectangle.Round(new RectangleF(m.X * .72f, m.Y * .72f, m.Width * .72f, m.Height * .72f));
+            e.HasMorePages = scheduler?.PrintStyle?.PrintPage(e.Graphics, area, scheduler, page++) ?? false;
         }
     }
 
