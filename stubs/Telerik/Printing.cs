@@ -25,10 +25,15 @@ namespace Telerik.WinControls.UI
         {
             base.OnPrintPage(e);
             var scheduler = AssociatedObject as RadScheduler;
-            // Mono places a printer's text in points whatever the page unit, so the page is drawn
-            // in points (72 to the inch; the margins are in hundredths of an inch).
-            e.Graphics.PageUnit = GraphicsUnit.Point;
-            Rectangle m = e.MarginBounds, area = Rectangle.Round(new RectangleF(m.X * .72f, m.Y * .72f, m.Width * .72f, m.Height * .72f));
+            // Mono places a printer's text in points whatever the page unit (a preview's text follows
+            // the page unit), so a printed page is drawn in points (72 to the inch; the margins are in
+            // hundredths of an inch).
+            Rectangle area = e.MarginBounds;
+            if (!PrintController.IsPreview)
+            {
+                e.Graphics.PageUnit = GraphicsUnit.Point;
+                area = Rectangle.Round(new RectangleF(area.X * .72f, area.Y * .72f, area.Width * .72f, area.Height * .72f));
+            }
             e.HasMorePages = scheduler?.PrintStyle?.PrintPage(e.Graphics, area, scheduler, page++) ?? false;
         }
     }
