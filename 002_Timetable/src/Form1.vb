@@ -8,7 +8,7 @@ Public Class Form1
     ''' <summary>
     ''' Holds the chapters; each ListView row mirrors one of them, linked by the title in column 1.
     ''' </summary>
-    Public timetable As List(Of Chapter)
+    Public timetable As New List(Of Chapter)
     
     Private Sub NewTimetableToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NewTimetableToolStripMenuItem.Click
         Form2.Show()
@@ -59,7 +59,7 @@ Public Class Form1
                 End Using
             End If
         Catch ex As Exception
-            'Display nothing
+            MessageBox.Show("The timetable could not be saved: " & ex.Message, "Productivity", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -152,9 +152,9 @@ Public Class Form1
 
     Private Sub DateToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DateToolStripMenuItem.Click
         Try
-            ' CDate parses with the current culture; text it cannot parse throws before any
-            ' chapter is touched.
-            Dim date1 As DateTime = CDate(InputBox("Enter the new date value in mm/dd/yyyy format.", "Productivity - Timetable Manager"))
+            ' Read in the month-first format asked for, whatever the culture; text it cannot parse
+            ' throws before any chapter is touched.
+            Dim date1 As DateTime = DateTime.ParseExact(InputBox("Enter the new date value in mm/dd/yyyy format.", "Productivity - Timetable Manager"), "M/d/yyyy", Globalization.CultureInfo.InvariantCulture)
             Dim selected As ListView.SelectedListViewItemCollection
             Dim item As ListViewItem
             Dim string1 As String

@@ -44,6 +44,7 @@ Public Class Form2
             Exit Sub
         End If
 
+        GroupBox2.Visible = False
         GroupBox3.Visible = True
         Label1.Text = "3"
         lblDate.Text = startDate.Date.ToString("d")
@@ -78,6 +79,8 @@ Public Class Form2
             MetroFramework.MetroMessageBox.Show(Me, "Timetable Setup Complete!", "Productivity", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Form1.ListView1.Items.Clear()
             For Each chap In Form1.timetable
+                ' A chapter never dragged into a day gets the last day.
+                If DragDropListBox1.Items.Contains(chap.title) Then chap.assign = endDate
                 Dim arr() As String = {chap.subject, chap.title, chap.assign.ToString("d"), chap.HoursNeeded, "O", "O"}
                 Dim itm As New ListViewItem(arr)
                 itm.SubItems(4).Font = New Font("Wingdings 2", 10, FontStyle.Regular)

@@ -24,20 +24,21 @@ Public Class TimetableTests
         Directory.Delete(folder, True)
     End Sub
 
-    ' Clicks, and answers the first modal window it opens: types into its text box, then presses
-    ' its accept button. Returns that window's caption, or Nothing when none opened.
+    ' Clicks, and answers each modal window it opens: types into its text box, then presses its
+    ' accept button. Returns the last window's caption, or Nothing when none opened.
     Shared Function Answer(click As ToolStripItem, Optional typed As String = Nothing) As String
         Return Answer(AddressOf click.PerformClick, typed)
     End Function
 
     Shared Function Answer(click As Action, Optional typed As String = Nothing) As String
         Dim caption As String = Nothing
+        Dim answered As New List(Of Form)
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick,
             Sub()
-                Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal)
+                Dim box = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Modal AndAlso Not answered.Contains(f))
                 If box Is Nothing Then Return
-                timer.Stop()
+                answered.Add(box)
                 caption = box.Text
                 If typed IsNot Nothing Then box.Controls.OfType(Of TextBox).First().Text = typed
                 If box.AcceptButton IsNot Nothing Then box.AcceptButton.PerformClick() Else box.Close()
@@ -130,20 +131,23 @@ Public Class TimetableTests
 
         Assert.Null(Plan(Today, Today.AddDays(1)))
         Assert.Equal(3, wizard.DragDropListBox1.Items.Count)
-        Drag("Algebra") : Drag("Optics")
+        Drag("Algebra")
         wizard.MetroTile4.PerformClick()
         Assert.Equal(Today.AddDays(1).ToString("d"), wizard.lblDate.Text)
         Drag("Cells")
         Assert.Equal("Productivity", Answer(AddressOf wizard.MetroTile4.PerformClick))
 
+        ' Optics, never dragged, gets the last day.
         Dim d0 = Today.ToString("d"), d1 = Today.AddDays(1).ToString("d")
-        Assert.Equal({"Maths|Algebra|" & d0 & "|0|O|O", "Physics|Optics|" & d0 & "|0|O|O", "Biology|Cells|" & d1 & "|0|O|O"}, Rows())
+        Assert.Equal({"Maths|Algebra|" & d0 & "|0|O|O", "Physics|Optics|" & d1 & "|0|O|O", "Biology|Cells|" & d1 & "|0|O|O"}, Rows())
         Assert.True(MyProject.Forms.Form1.Visible)
     End Sub
 
     <Fact>
     Sub TimetableSavedAfterSecondWizardRunLoadsBackWithItsRowsOnlyAndMarksAndStillRefusesRevised()
         RunWizard()
+        MyProject.Forms.Form1.SaveFileDialog1.FileName = Path.Combine(folder, "missing", "saved.timetable")
+        Assert.Equal("Productivity", Answer(MyProject.Forms.Form1.SaveTimetableToolStripMenuItem))
         RunWizard()
         Dim shown = Rows()
         Assert.Equal(3, shown.Length)
@@ -212,6 +216,7 @@ Public Class TimetableTests
 
     <Fact>
     Sub ClearChaptersDropsTodaysChapters()
+        MyProject.Forms.Form1.ClearChaptersToolStripMenuItem.PerformClick()
         LoadOwn()
         MyProject.Forms.Form1.ClearChaptersToolStripMenuItem.PerformClick()
         Assert.Equal({"Algebra", "Optics"}, MyProject.Forms.Form1.timetable.Select(Function(c) c.title))
