@@ -46,9 +46,10 @@ Partial Public Class RadRibbonForm1
     End Sub
 
     Private Sub RadSchedulerReminder1_ItemOpened(sender As Object, e As RadOpenItemArgs) Handles RadSchedulerReminder1.ItemOpened
-        Dim dialog As New EditAppointmentDialog(e.RemindObject, RadScheduler1)
-        dialog.ThemeName = RadScheduler1.ThemeName
-        dialog.ShowDialog(Me)
+        Using dialog As New EditAppointmentDialog(e.RemindObject, RadScheduler1)
+            dialog.ThemeName = RadScheduler1.ThemeName
+            dialog.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub RadSchedulerReminder1_RemindObjectShown(sender As Object, e As RadRemindObjectArgs)
@@ -79,15 +80,16 @@ Partial Public Class RadRibbonForm1
 
     Private Sub radButtonElement_Click(sender As Object, e As EventArgs)
         Dim button As RadButtonElement = TryCast(sender, RadButtonElement)
-        Dim dialog As New EditAppointmentDialog(DirectCast(button.Tag, IEvent), RadScheduler1)
+        Using dialog As New EditAppointmentDialog(DirectCast(button.Tag, IEvent), RadScheduler1)
 
-        dialog.ShowDialog(Me)
+            dialog.ShowDialog(Me)
+        End Using
     End Sub
 
     Private Sub RadScheduler1_ActiveViewChanged(sender As Object, e As Telerik.WinControls.UI.SchedulerViewChangedEventArgs) Handles RadScheduler1.ActiveViewChanged
-        ' Every view type other than Month is treated as a day-based view here. Half-hour scale is
+        ' Only the day-based views (Day, Week) have a scale and work hours. Half-hour scale is
         ' restored only on a real type change, while scrolling to work hours runs on every change.
-        If TryCast(e.NewView, SchedulerMonthView) Is Nothing Then
+        If TryCast(e.NewView, SchedulerDayViewBase) IsNot Nothing Then
             Dim dayView As SchedulerDayViewBase = TryCast(RadScheduler1.ActiveView, SchedulerDayViewBase)
             If Not e.OldView Is Nothing AndAlso Not e.NewView Is Nothing Then
                 If Not e.NewView.ViewType = e.OldView.ViewType Then
@@ -124,7 +126,7 @@ Partial Public Class RadRibbonForm1
     End Sub
 
     Private Sub RadSchedulerNavigator1_ShowWeekendStateChanged(sender As Object, args As Telerik.WinControls.UI.StateChangedEventArgs) Handles RadSchedulerNavigator1.ShowWeekendStateChanged
-        If TryCast(RadScheduler1.ActiveView, SchedulerMonthView) Is Nothing Then
+        If TryCast(RadScheduler1.ActiveView, SchedulerDayViewBase) IsNot Nothing Then
             ' After the weekend toggle, the ruler width is reapplied and the view scrolls to the
             ' top, then to work hours.
             DirectCast(RadScheduler1.ActiveView, SchedulerDayViewBase).RulerWidth = 45
@@ -152,9 +154,10 @@ Partial Public Class RadRibbonForm1
     End Sub
 
     Private Sub RadReminder1_ItemOpened(ByVal sender As Object, ByVal e As Telerik.WinControls.UI.RadOpenItemArgs) Handles RadReminder1.ItemOpened
-        Dim dialog As New EditAppointmentDialog(e.RemindObject, RadScheduler1)
-        Telerik.WinControls.ThemeResolutionService.ApplyThemeToControlTree(dialog, RadScheduler1.ThemeName)
-        dialog.ShowDialog()
+        Using dialog As New EditAppointmentDialog(e.RemindObject, RadScheduler1)
+            Telerik.WinControls.ThemeResolutionService.ApplyThemeToControlTree(dialog, RadScheduler1.ThemeName)
+            dialog.ShowDialog()
+        End Using
     End Sub
 
     Private Sub RadButton3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadButton3.Click

@@ -144,10 +144,15 @@ Public Class SchedulerTests
     End Sub
 
     <Fact>
-    Sub WeekendToggleResetsTheRulerAndScrollsToWorkHours()
+    Sub WeekendToggleResetsTheRulerAndScrollsToWorkHoursAndLeavesTheTimelineAlone()
+        Dim weekend As CheckBox = form.RadSchedulerNavigator1.Controls.OfType(Of CheckBox)().Single()
+        OpenBackstage(form.BackstageTabItem3)
+        form.radioDetails.PerformClick()
+        weekend.Checked = False
+        form.radioWeekly.PerformClick()
         Dim element As SchedulerDayViewElement = form.RadScheduler1.SchedulerElement.ViewElement
         element.DataAreaElement.ScrollView.Value = Point.Empty
-        form.RadSchedulerNavigator1.Controls.OfType(Of CheckBox)().Single().Checked = False
+        weekend.Checked = True
         Assert.Equal(45, element.GetDayViewBase().RulerWidth)
         Assert.Equal(8 * 2 * 20, element.DataAreaElement.ScrollView.Value.Y)
     End Sub

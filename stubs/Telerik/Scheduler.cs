@@ -66,7 +66,7 @@ namespace Telerik.WinControls.UI
         public DateTime EndDate => StartDate.AddDays(Days).AddTicks(-1);
     }
 
-    // Day, Week and Timeline: one column per day, rows of RangeFactor minutes.
+    // Day and Week: one column per day, rows of RangeFactor minutes.
     public class SchedulerDayViewBase : SchedulerView
     {
         readonly SchedulerViewType type;
@@ -108,6 +108,14 @@ namespace Telerik.WinControls.UI
         internal override int Days => 7 * WeekCount;
     }
 
+    // Seven days from the current date, drawn as a row of day cells; it is not a day view.
+    public class SchedulerTimelineView : SchedulerView
+    {
+        public override SchedulerViewType ViewType => SchedulerViewType.Timeline;
+
+        internal override int Days => 7;
+    }
+
     public class SchedulerViewChangedEventArgs : EventArgs
     {
         public SchedulerViewChangedEventArgs(SchedulerView oldView, SchedulerView newView) { OldView = oldView; NewView = newView; }
@@ -138,7 +146,7 @@ namespace Telerik.WinControls.UI
     public class RadScheduler : Control
     {
         internal const int HeaderHeight = 24, RowHeight = 20;
-        readonly SchedulerView[] views = { new SchedulerDayView(), new SchedulerDayViewBase(SchedulerViewType.Week), new SchedulerMonthView(), new SchedulerDayViewBase(SchedulerViewType.Timeline) };
+        readonly SchedulerView[] views = { new SchedulerDayView(), new SchedulerDayViewBase(SchedulerViewType.Week), new SchedulerMonthView(), new SchedulerTimelineView() };
         SchedulerViewType type = SchedulerViewType.Day;
         int scroll;
         internal DateTime CurrentDate { get; set; } = DateTime.Today;
@@ -226,7 +234,7 @@ namespace Telerik.WinControls.UI
         {
             base.OnPaint(e);
             if (ActiveView is SchedulerDayViewBase view) PaintDays(e.Graphics, view);
-            else PaintMonth(e.Graphics, (SchedulerMonthView)ActiveView);
+            else PaintCells(e.Graphics, ActiveView);
         }
 
         void PaintDays(Graphics g, SchedulerDayViewBase view)
@@ -262,9 +270,10 @@ namespace Telerik.WinControls.UI
                 g.DrawString(days[i].ToString("ddd d MMM", DateTimeFormat), Font, Brushes.Black, view.RulerWidth + i * width + 4, 5);
         }
 
-        void PaintMonth(Graphics g, SchedulerMonthView view)
+        // Month and Timeline: a cell per day, seven to a row.
+        void PaintCells(Graphics g, SchedulerView view)
         {
-            float width = Width / 7f, height = (Height - HeaderHeight) / (float)view.WeekCount;
+            float width = Width / 7f, height = (Height - HeaderHeight) / (float)(view.Days / 7);
             for (int i = 0; i < 7; i++)
                 g.DrawString(DateTimeFormat.GetAbbreviatedDayName(view.StartDate.AddDays(i).DayOfWeek), Font, Brushes.Black, i * width + 4, 5);
             for (int i = 0; i < view.Days; i++)
