@@ -41,8 +41,8 @@ namespace OblaLio
                     // The low and high words of LParam hold the click point in client coordinates,
                     // so a click left of or above the control gives negative values and falls
                     // outside ClientRectangle.
-                    short x = Win32.UnsafeNativeMethods.LoWord((uint)m.LParam.ToInt32());
-                    short y = Win32.UnsafeNativeMethods.HiWord((uint)m.LParam.ToInt32());
+                    short x = Win32.UnsafeNativeMethods.LoWord((uint)m.LParam.ToInt64());
+                    short y = Win32.UnsafeNativeMethods.HiWord((uint)m.LParam.ToInt64());
 
                     Point pos = new Point(x, y);
                     if (!this.ClientRectangle.Contains(pos))
@@ -99,8 +99,8 @@ namespace OblaLio
             switch (m.Msg)
             {
                 case WM_LBUTTONDOWN:
-                    short x = Win32.UnsafeNativeMethods.LoWord((uint)m.LParam.ToInt32());
-                    short y = Win32.UnsafeNativeMethods.HiWord((uint)m.LParam.ToInt32());
+                    short x = Win32.UnsafeNativeMethods.LoWord((uint)m.LParam.ToInt64());
+                    short y = Win32.UnsafeNativeMethods.HiWord((uint)m.LParam.ToInt64());
 
                     Point pos = new Point(x, y);
                     // Unlike the combo box, the click is still passed on to base.WndProc after the

@@ -144,7 +144,7 @@ namespace OblaLio
                 return false;
             // The executable is resolved through PATH by Process.Start, since UseShellExecute is
             // false; this can differ from the directory ProgramExists found.
-            var tf = Process.Start(new ProcessStartInfo("tf.exe")
+            using (var tf = Process.Start(new ProcessStartInfo("tf.exe")
             {
                 WindowStyle = ProcessWindowStyle.Hidden,
                 UseShellExecute = false,
@@ -153,21 +153,24 @@ namespace OblaLio
                 RedirectStandardOutput = true, 
                 RedirectStandardError = true,
                 Arguments = tfArgs
-            });
-            // Waits until the Process exits and closes
-            tf.WaitForExit(); 
-            // Standard error is read only after exit and standard output is never read. Output
-            // large enough to fill a redirected pipe buffer would block the tool before it exits.
-            if (tf.ExitCode != 0)
+            }))
             {
-                string message = tf.StandardError.ReadToEnd();
-                // A modal error box is shown on any failure, so this cannot run unattended without
-                // someone dismissing it.
-                MessageBox.Show(null, message, string.Format("Cannot {0} file", action),
-                                MessageBoxButtons.OK, MessageBoxIcon.Error);
-                return false;
+                // Both pipes are read while the tool runs, so a full pipe cannot block it.
+                var error = tf.StandardError.ReadToEndAsync();
+                tf.StandardOutput.ReadToEnd();
+                // Waits until the Process exits and closes
+                tf.WaitForExit(); 
+                if (tf.ExitCode != 0)
+                {
+                    string message = error.Result;
+                    // A modal error box is shown on any failure, so this cannot run unattended without
+                    // someone dismissing it.
+                    MessageBox.Show(null, message, string.Format("Cannot {0} file", action),
+                                    MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    return false;
+                }
+                return true;
             }
-            return true;
         }
         #endregion
     }

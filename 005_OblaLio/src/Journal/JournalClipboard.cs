@@ -1003,9 +1003,7 @@ namespace OblaLio.Journal
         {
             RetryHelper.Execute<Exception>(RetryCount, new Task(() =>
             {
-                // The copy argument is ignored: data is always set with copy true, so it remains
-                // after the application exits.
-                SetDataObject(data, true);
+                SetDataObject(data, copy);
             }));
         }
 

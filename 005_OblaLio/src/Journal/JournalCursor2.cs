@@ -22,7 +22,7 @@ namespace OblaLio.Journal
         private static MouseEventArgs mouseEventArgs = null;
 
         private static bool visible;
-        private static Point screenCursorPosition;
+        private static Point screenCursorPosition = new Point(-1, -1);
         private static Point localCursorPosition;
         private static UnsafeNativeMethods.WNDCLASSEX cursorClass;
         private static IntPtr cursor;

@@ -490,7 +490,7 @@ namespace OblaLio.Journal
             {
                 outString = outString + " "
                                     + JournalManager.Instance.CurrentRunningJournalFile
-                                    + atStepEndString
+                                    + atStepString
                                     + JournalManager.Instance.JournalReplayingStepNumber
                                     + atStepEndString;
             }

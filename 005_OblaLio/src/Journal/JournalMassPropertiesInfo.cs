@@ -116,12 +116,12 @@ namespace OblaLio.Journal
         }
 
         /// <summary>
-        /// The hash comes from object identity while Equals compares values, so a hashed lookup
-        /// matches only the same instance.
+        /// The hash comes from the layout flag alone, the only value Equals compares exactly, so
+        /// equal entries share a bucket.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return isLayout.GetHashCode();
         }
 
         // Equals is used by Hashtable to see if keys are the same
