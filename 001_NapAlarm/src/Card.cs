@@ -22,11 +22,11 @@ namespace NapAlarm
         {
 
         }
-        public Card(string c, string b, int r)
+        public Card(string content, string back, int recall)
         {
-            Content = c;
-            Back = b;
-            Recall = r;
+            Content = content;
+            Back = back;
+            Recall = recall;
         }
     }
 }

@@ -24,11 +24,11 @@ namespace FlashCards
         /// removing it breaks deserialization.
         /// </summary>
         public Card(){}
-        public Card(String c, String b, int r)
+        public Card(String content, String back, int recall)
         {
-            this.Content = c;
-            this.Back = b;
-            this.Recall = r;
+            this.Content = content;
+            this.Back = back;
+            this.Recall = recall;
         }
     }
 }
