@@ -31,11 +31,11 @@ Public Class Chapter
     ''' <summary>
     ''' Complete and revised start as "O" (not done), as the rows show them.
     ''' </summary>
-    Public Sub New(t As String, a As DateTime, s As String)
+    Public Sub New(title As String, assign As DateTime, subject As String)
 
-        title = t
-        assign = a
-        subject = s
+        Me.title = title
+        Me.assign = assign
+        Me.subject = subject
         HoursNeeded = 0
     End Sub
 

@@ -19,30 +19,30 @@ Public Class Form1
     Private Sub LoadTimetableToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LoadTimetableToolStripMenuItem.Click
         Try
             If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Dim x As New Xml.Serialization.XmlSerializer(GetType(List(Of Chapter)))
+                Dim serializer As New Xml.Serialization.XmlSerializer(GetType(List(Of Chapter)))
                 Using reader As IO.FileStream = IO.File.OpenRead(OpenFileDialog1.FileName)
                     ' The list is replaced only after deserialization succeeds; a bad file leaves
                     ' the previous timetable.
-                    timetable = CType(x.Deserialize(reader), List(Of Chapter))
+                    timetable = CType(serializer.Deserialize(reader), List(Of Chapter))
                 End Using
                 ListView1.Items.Clear()
                 For Each chapter As Chapter In timetable
                     Dim items() As String = {chapter.subject, chapter.title, CStr(chapter.assign), CStr(chapter.HoursNeeded), CStr(chapter.complete), CStr(chapter.revised)}
-                    Dim list As New ListViewItem(items)
+                    Dim row As New ListViewItem(items)
                     ' A chapter counts as overdue when its date is before today and it is still
                     ' "O" (not done).
                     If chapter.assign < Now.Date Then
                         If chapter.complete = "O"c Then
-                            list.BackColor = Color.Red
+                            row.BackColor = Color.Red
                         End If
                     End If
                     ' Without this, the item's own style overrides the subitem fonts set below.
-                    list.UseItemStyleForSubItems = False
+                    row.UseItemStyleForSubItems = False
                     ' Columns 4 and 5 hold the characters "O" and "P"; Wingdings 2 draws them as
                     ' symbols rather than letters.
-                    list.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
-                    list.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
-                    ListView1.Items.Add(list)
+                    row.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                    row.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                    ListView1.Items.Add(row)
                 Next
             End If
         Catch ex As Exception
@@ -53,9 +53,9 @@ Public Class Form1
     Private Sub SaveTimetableToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveTimetableToolStripMenuItem.Click
         Try
             If SaveFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                Dim x As New Xml.Serialization.XmlSerializer(timetable.GetType)
+                Dim serializer As New Xml.Serialization.XmlSerializer(timetable.GetType)
                 Using writer As IO.FileStream = IO.File.Create(SaveFileDialog1.FileName)
-                    x.Serialize(writer, timetable)
+                    serializer.Serialize(writer, timetable)
                 End Using
             End If
         Catch ex As Exception
@@ -65,19 +65,19 @@ Public Class Form1
 
     Private Sub MarkAsDoneOnceToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MarkAsDoneOnceToolStripMenuItem.Click
         Try
-            Dim item As ListView.SelectedListViewItemCollection
-            Dim theItem As ListViewItem
-            Dim tmp As String
-            item = ListView1.SelectedItems
+            Dim selected As ListView.SelectedListViewItemCollection
+            Dim item As ListViewItem
+            Dim title As String
+            selected = ListView1.SelectedItems
             ' MultiSelect is off, so at most one row is selected; with none, this index throws and
             ' the Catch leaves everything unchanged.
-            theItem = item(0)
-            theItem.SubItems(4).Text = "P"
-            tmp = theItem.SubItems(1).Text
+            item = selected(0)
+            item.SubItems(4).Text = "P"
+            title = item.SubItems(1).Text
             For Each chapter As Chapter In timetable
                 ' Rows are matched to chapters by title only, so every chapter sharing that title
                 ' is updated.
-                If tmp = chapter.title Then
+                If title = chapter.title Then
                     chapter.complete = "P"c
                 End If
             Next
@@ -88,23 +88,23 @@ Public Class Form1
 
     Private Sub MarkAsRevisedToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MarkAsRevisedToolStripMenuItem.Click
         Try
-            Dim item As ListView.SelectedListViewItemCollection
-            Dim theItem As ListViewItem
-            Dim tmp As String
-            item = ListView1.SelectedItems
-            theItem = item(0)
+            Dim selected As ListView.SelectedListViewItemCollection
+            Dim item As ListViewItem
+            Dim title As String
+            selected = ListView1.SelectedItems
+            item = selected(0)
             ' A chapter must be done once before it can be revised; the check reads the row text,
             ' not the chapter.
-            If theItem.SubItems(4).Text = "O" Then
+            If item.SubItems(4).Text = "O" Then
                 MessageBox.Show("Chapter needs to be done once before revising.", "Productivity", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             Else
-                theItem.SubItems(5).Text = "P"
-                theItem.BackColor = Color.Green
+                item.SubItems(5).Text = "P"
+                item.BackColor = Color.Green
             End If
-            tmp = theItem.SubItems(1).Text
+            title = item.SubItems(1).Text
             For Each chapter As Chapter In timetable
-                If tmp = chapter.title Then
+                If title = chapter.title Then
                     chapter.revised = "P"c
                 End If
             Next
@@ -125,16 +125,16 @@ Public Class Form1
         ListView1.Items.Clear()
         For Each chapter As Chapter In timetable
             Dim items() As String = {chapter.subject, chapter.title, CStr(chapter.assign), CStr(chapter.HoursNeeded), CStr(chapter.complete), CStr(chapter.revised)}
-            Dim list As New ListViewItem(items)
+            Dim row As New ListViewItem(items)
             If chapter.assign < Now.Date Then
                 If chapter.complete = "O"c Then
-                    list.BackColor = Color.Red
+                    row.BackColor = Color.Red
                 End If
             End If
-            list.UseItemStyleForSubItems = False
-            list.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
-            list.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
-            ListView1.Items.Add(list)
+            row.UseItemStyleForSubItems = False
+            row.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+            row.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+            ListView1.Items.Add(row)
         Next
     End Sub
     Private Sub ViewAllChaptersToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ViewAllChaptersToolStripMenuItem.Click
@@ -142,9 +142,9 @@ Public Class Form1
         TodayChapters.ListView1.Items.Clear()
         For Each chapter As Chapter In timetable
             If chapter.assign.Date = Today Then
-                Dim item() As String = {chapter.subject, chapter.title, CStr(chapter.HoursNeeded)}
-                Dim list As New ListViewItem(item)
-                TodayChapters.ListView1.Items.Add(list)
+                Dim items() As String = {chapter.subject, chapter.title, CStr(chapter.HoursNeeded)}
+                Dim row As New ListViewItem(items)
+                TodayChapters.ListView1.Items.Add(row)
             End If
         Next
         TodayChapters.Show()
@@ -154,27 +154,27 @@ Public Class Form1
         Try
             ' Read in the month-first format asked for, whatever the culture; text it cannot parse
             ' throws before any chapter is touched.
-            Dim date1 As DateTime = DateTime.ParseExact(InputBox("Enter the new date value in mm/dd/yyyy format.", "Productivity - Timetable Manager"), "M/d/yyyy", Globalization.CultureInfo.InvariantCulture)
+            Dim newDate As DateTime = DateTime.ParseExact(InputBox("Enter the new date value in mm/dd/yyyy format.", "Productivity - Timetable Manager"), "M/d/yyyy", Globalization.CultureInfo.InvariantCulture)
             Dim selected As ListView.SelectedListViewItemCollection
             Dim item As ListViewItem
-            Dim string1 As String
+            Dim title As String
             selected = ListView1.SelectedItems
             item = selected(0)
-            string1 = item.SubItems(1).Text
+            title = item.SubItems(1).Text
             For Each chapter As Chapter In timetable
-                If chapter.title = string1 Then
-                    chapter.assign = date1
+                If chapter.title = title Then
+                    chapter.assign = newDate
                 End If
             Next
             ListView1.Items.Clear()
             For Each chapter As Chapter In timetable
                 ' This rebuild shows the short date and sets no overdue colour.
                 Dim items() As String = {chapter.subject, chapter.title, chapter.assign.ToString("d"), CStr(chapter.HoursNeeded), CStr(chapter.complete), CStr(chapter.revised)}
-                Dim list As New ListViewItem(items)
-                list.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
-                list.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
-                list.UseItemStyleForSubItems = False
-                ListView1.Items.Add(list)
+                Dim row As New ListViewItem(items)
+                row.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                row.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                row.UseItemStyleForSubItems = False
+                ListView1.Items.Add(row)
             Next
         Catch ex As Exception
 
@@ -188,23 +188,23 @@ Public Class Form1
             Dim hours As Integer = CInt(InputBox("Enter the new value.", "Productivity - Timetable Manager"))
             Dim selected As ListView.SelectedListViewItemCollection
             Dim item As ListViewItem
-            Dim string1 As String
+            Dim title As String
             selected = ListView1.SelectedItems
             item = selected(0)
-            string1 = item.SubItems(1).Text
+            title = item.SubItems(1).Text
             For Each chapter As Chapter In timetable
-                If chapter.title = string1 Then
+                If chapter.title = title Then
                     chapter.HoursNeeded = hours
                 End If
             Next
             ListView1.Items.Clear()
             For Each chapter As Chapter In timetable
                 Dim items() As String = {chapter.subject, chapter.title, chapter.assign.ToString("d"), CStr(chapter.HoursNeeded), CStr(chapter.complete), CStr(chapter.revised)}
-                Dim list As New ListViewItem(items)
-                list.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
-                list.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
-                list.UseItemStyleForSubItems = False
-                ListView1.Items.Add(list)
+                Dim row As New ListViewItem(items)
+                row.SubItems(4).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                row.SubItems(5).Font = New Drawing.Font("Wingdings 2", 10, FontStyle.Regular)
+                row.UseItemStyleForSubItems = False
+                ListView1.Items.Add(row)
             Next
         Catch ex As Exception
 
