@@ -97,8 +97,8 @@ Partial Public Class RadRibbonForm1
                 End If
             End If
 
-            Dim ele As SchedulerDayViewElement = TryCast(RadScheduler1.SchedulerElement.ViewElement, SchedulerDayViewElement)
-            ele.DataAreaElement.Table.ScrollToWorkHours()
+            Dim dayViewElement As SchedulerDayViewElement = TryCast(RadScheduler1.SchedulerElement.ViewElement, SchedulerDayViewElement)
+            dayViewElement.DataAreaElement.Table.ScrollToWorkHours()
         End If
 
         ' WeekCount is reset to 5 only when entering Month from another view type. Moving within
@@ -112,16 +112,12 @@ Partial Public Class RadRibbonForm1
         Select Case RadScheduler1.ActiveViewType
             Case SchedulerViewType.Day
                 radioDaily.ToggleState = Enumerations.ToggleState.On
-                Exit Select
             Case SchedulerViewType.Week
                 radioWeekly.ToggleState = Enumerations.ToggleState.On
-                Exit Select
             Case SchedulerViewType.Month
                 radioMonthly.ToggleState = Enumerations.ToggleState.On
-                Exit Select
             Case SchedulerViewType.Timeline
                 radioDetails.ToggleState = Enumerations.ToggleState.On
-                Exit Select
         End Select
     End Sub
 
@@ -166,13 +162,13 @@ Partial Public Class RadRibbonForm1
     End Sub
 
     Private Sub RadButton4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RadButton4.Click
-        Dim p As New RadPrintPreviewDialog()
-        p.ThemeName = RadScheduler1.ThemeName
+        Dim dialog As New RadPrintPreviewDialog()
+        dialog.ThemeName = RadScheduler1.ThemeName
 
         RadPrintDocument1.AssociatedObject = RadScheduler1
-        p.Document = RadPrintDocument1
+        dialog.Document = RadPrintDocument1
 
-        p.ShowDialog()
+        dialog.ShowDialog()
         ' Re-selects the button matching whatever print style is current after the dialog, without
         ' switching the view.
         UpdateSelectedStyle()
