@@ -96,7 +96,7 @@ namespace OblaLio
         /// <summary>
         /// This variable holds the current version of the framework.
         /// </summary>
-        private static double activeVersion = 1.0f;
+        private static double activeVersion = 1.0;
         #endregion
     }
 }

@@ -58,7 +58,7 @@ Module SetAutoBlock
             Dim workPart As Tag
             Dim part As Tag = Nothing
             Dim objType As Integer
-            Dim dummyObjType As Integer
+            Dim objSubtype As Integer
             Dim counter As Integer = 0
             Dim status As Boolean = False
             Dim jobAppData As New UFCamgeom.AppData
@@ -78,8 +78,8 @@ Module SetAutoBlock
             ' passed in; a zero tag ends the loop.
             theUfSession.Obj.CycleObjsInPart(workPart, 70, part)
             Do
-                theUfSession.Obj.AskTypeAndSubtype(part, objType, dummyObjType)
-                If dummyObjType = 0 Then
+                theUfSession.Obj.AskTypeAndSubtype(part, objType, objSubtype)
+                If objSubtype = 0 Then
                     ' Keeps the last match, which is used only when the count is one.
                     partGeomInputs(0) = part
                     counter += 1
