@@ -46,8 +46,8 @@ namespace OblaLio {
     }
 
     protected override void WndProc(ref Message m) {
-      // Message 2 is WM_DESTROY; once the window handle is gone, later resize handling is skipped.
-      if (m.Msg == 2) { destroyed = true; }
+      // Once the window handle is gone, later resize handling is skipped.
+      if (m.Msg == Win32.UnsafeNativeMethods.WM_DESTROY) { destroyed = true; }
       base.WndProc(ref m);
     }
 
