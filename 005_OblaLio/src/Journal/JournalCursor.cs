@@ -113,10 +113,10 @@ namespace OblaLio.Journal
 
         public void ShowCursor()
         {
-            // HWND_TOPMOST (-1) with flags 0x51 (SWP_NOSIZE | SWP_NOACTIVATE | SWP_SHOWWINDOW)
-            // shows the window above others without taking focus from the replayed application;
+            // Shows the window above others without taking focus from the replayed application;
             // the zero size is ignored.
-            UnsafeNativeMethods.SetWindowPos( Handle, new IntPtr( -1 ), Location.X, Location.Y, 0, 0, 0x51 );
+            UnsafeNativeMethods.SetWindowPos( Handle, UnsafeNativeMethods.HWND_TOPMOST, Location.X, Location.Y, 0, 0,
+                UnsafeNativeMethods.SWP_NOSIZE | UnsafeNativeMethods.SWP_NOACTIVATE | UnsafeNativeMethods.SWP_SHOWWINDOW );
         }
 
         protected override void OnPaint( PaintEventArgs e )

@@ -74,7 +74,6 @@ namespace OblaLio.Journal
 
             cursorClass = new UnsafeNativeMethods.WNDCLASSEX();
             cursorClass.cbSize = (UInt32)Marshal.SizeOf(typeof(UnsafeNativeMethods.WNDCLASSEX));
-            // The style value is taken as it stands from the inline note.
             cursorClass.style = 0x0803; // CS_VREDRAW CS_HREDRAW CS_SAVEBITS
             // The delegate is stored in a static field, which keeps it alive while the native
             // window may still call it.
